@@ -6,7 +6,7 @@ Imports System.Windows.Forms
 Module modRailRoadNet
 
 Private Declare Function SendMessage Lib "user32.dll" Alias "SendMessage" (ByVal hWnd As IntPtr, ByVal msg As Int32, ByVal wParam As Int32, ByVal lParam As IntPtr) As Int32
-Public Declare Function FindWindow Lib "user32.dll" Alias "FindWindow" (ByVal strClassName As String, ByVal strWindowName As String) As Int32
+Public Declare Function FindWindow Lib "user32.dll" Alias "FindWindow" (<Runtime.InteropServices.MarshalAs(Runtime.InteropServices.UnmanagedType.LPStr)> ByVal strClassName As String, ByVal strWindowName As String) As Int32
 Friend Handle As IntPtr
 Friend Const WM_USER As Long = 1024
 Friend Const WM_USER_END As Long = 32767
@@ -92,31 +92,31 @@ Public Class clsRailRoadNet
     ''' </summary>
     Dim EventNeeded(4) As Boolean
 
-    Public ReadOnly Property HasOptionWindow() As Boolean Implements X10Interfaces.IPlugin.HasOptionWindow
+    Public ReadOnly Property HasOptionWindow() As Boolean Implements X10Interfaces.IPluginBase.HasOptionWindow
         Get
             Return True
         End Get
     End Property
 
-    Public ReadOnly Property PluginID() As Integer Implements X10Interfaces.IPlugin.PluginID
+    Public ReadOnly Property PluginID() As Integer Implements X10Interfaces.IPluginBase.PluginID
         Get
             Return MyPluginID
         End Get
     End Property
 
-    Public ReadOnly Property PluginName() As String Implements X10Interfaces.IPlugin.PluginName
+    Public ReadOnly Property PluginName() As String Implements X10Interfaces.IPluginBase.PluginName
         Get
             Return "RailRoad.NET"
         End Get
     End Property
 
-    Public ReadOnly Property PluginType() As X10Interfaces.EnumPluginType Implements X10Interfaces.IPlugin.PluginType
+    Public ReadOnly Property PluginType() As X10Interfaces.EnumPluginType Implements X10Interfaces.IPluginBase.PluginType
         Get
             Return EnumPluginType.Input_Output
         End Get
     End Property
 
-    Public Sub LoadPlugin(ByRef xHost As X10Interfaces.IHost) Implements X10Interfaces.IPlugin.LoadPlugin
+    Public Sub LoadPlugin(ByRef xHost As X10Interfaces.IHost) Implements X10Interfaces.IPluginBase.LoadPlugin
         ' The handler is attached before mHost is set. Detection runs silently, and only when no
         ' window handle is known yet.
         AddHandler clsSendmessageReceiver.MessageReceived, AddressOf SendmessageReceived
@@ -126,11 +126,11 @@ Public Class clsRailRoadNet
         End If
     End Sub
 
-    Public Sub ShowOptions() Implements X10Interfaces.IPlugin.ShowOptions
+    Public Sub ShowOptions() Implements X10Interfaces.IPluginBase.ShowOptions
 
     End Sub
 
-    Public Sub UnloadPlugin() Implements X10Interfaces.IPlugin.UnloadPlugin
+    Public Sub UnloadPlugin() Implements X10Interfaces.IPluginBase.UnloadPlugin
         ' The handler is removed before mHost is cleared, because SendmessageReceived dereferences
         ' mHost.
         RemoveHandler clsSendmessageReceiver.MessageReceived, AddressOf SendmessageReceived

@@ -225,6 +225,8 @@ Public Class clsLokOutput
     End Property
 
     Public Sub LoadPlugin(ByRef mHost As X10Interfaces.IHost) Implements X10Interfaces.IPluginBase.LoadPlugin
+        ' The parameter hides the module's mHost, which NeuErkennen reads, so it is handed on.
+        modRailRoadNet.mHost = mHost
         ' Detection only runs while Handle is still 0.
         If Handle = 0 Then
             NeuErkennen(False)
