@@ -70,9 +70,9 @@ Friend mHost As IHost
     End Sub
 
     Friend Function Zeichen(ByVal Str As String, ByVal Index As Integer) As String
-        ' This returns an empty string when Index is at or past the end instead of letting
-        ' Substring throw.
-        If Str.Length <= Index Then Return ""
+        ' This returns an empty string for Nothing and when Index is at or past the end instead
+        ' of letting Substring throw.
+        If Len(Str) <= Index Then Return ""
         Return Str.Substring(Index, 1)
     End Function
 
@@ -121,13 +121,16 @@ Public Class clsRailRoadNet
         ' window handle is known yet.
         AddHandler clsSendmessageReceiver.MessageReceived, AddressOf SendmessageReceived
         mHost = xHost
+        ÖffneKategorien()
         If Handle = 0 Then
             NeuErkennen(False)
         End If
     End Sub
 
     Public Sub ShowOptions() Implements X10Interfaces.IPluginBase.ShowOptions
-
+        Dim Einstellungen As New frmEinstellungen(Me)
+        Einstellungen.ShowDialog()
+        SaveKategorien()
     End Sub
 
     Public Sub UnloadPlugin() Implements X10Interfaces.IPluginBase.UnloadPlugin
@@ -267,13 +270,13 @@ Public Class clsRailRoadNet
                             Info.Show(EnumInfowichtigkeit.KritischerFehler, "Unbekannter Fehler bei RRN!")
                     End Select
                 Case 3
-                    If EventNeeded(3) Then mHost.EventRaised(New StrucEvent(MyPluginID, 3, m.LParam.ToString))
-                    If EventNeeded(5) Then mHost.EventRaised(New StrucEvent(MyPluginID, 5, m.LParam.ToString & "&" & m.WParam.ToString))
-                    ' Event 4 is raised only for a WParam that has an entry in LokKategorien. Its
-                    ' text joins LParam and the mapped value with "&".
-                    If EventNeeded(4) AndAlso _
+                    If EventNeeded(2) Then mHost.EventRaised(New StrucEvent(MyPluginID, 2, m.LParam.ToString))
+                    If EventNeeded(4) Then mHost.EventRaised(New StrucEvent(MyPluginID, 4, m.WParam.ToString & "&" & m.LParam.ToString))
+                    ' Event 3 is raised only for a WParam that has an entry in LokKategorien. Its
+                    ' text joins the mapped category and LParam with "&", as CatchAddinfo stores it.
+                    If EventNeeded(3) AndAlso _
                     LokKategorien.ContainsKey(m.WParam) Then _
-                        mHost.EventRaised(New StrucEvent(MyPluginID, 4, m.LParam.ToString & "&" & LokKategorien(m.WParam)))
+                        mHost.EventRaised(New StrucEvent(MyPluginID, 3, LokKategorien(m.WParam) & "&" & m.LParam.ToString))
             End Select
         End If
     End Sub

@@ -69,6 +69,7 @@ Public Class clsLokOutput
                 End If
                 TheAction.Description = "SL Geschwindigkeit: " & CInt(AI)
                 TheAction.AdditionalInformation = CInt(AI)
+                Return True
             Case 6
                 Dim AI As String = InputBox("Bitte geben Sie die Funktionsnummer (0-4) an.", "Funktionsnumer", Zeichen(TheAction.AdditionalInformation, 1))
                 If Not IsNumeric(AI) Then Exit Function
@@ -76,7 +77,7 @@ Public Class clsLokOutput
                     Return False
                 End If
                 Dim dlg As New dlgAnAus
-                Dim Modus As Integer = dlg.GetModus(CInt(Zeichen(TheAction.AdditionalInformation, 0)))
+                Dim Modus As Integer = dlg.GetModus(Val(Zeichen(TheAction.AdditionalInformation, 0)))
                 dlg.Dispose()
                 If Modus = 0 Then
                     Return False
@@ -86,6 +87,7 @@ Public Class clsLokOutput
                 ' (toggle) with function 2 gives "32". Mode 1 to 3 and function 0 to 4 are always
                 ' single digits, so each keeps its position.
                 TheAction.AdditionalInformation = Modus & CInt(AI)
+                Return True
             Case 8, 9, 10
                 Dim dlg As New dlgAnAus
                 Dim Modus As Integer = dlg.GetModus(CInt(TheAction.AdditionalInformation))
@@ -108,6 +110,7 @@ Public Class clsLokOutput
                 End If
                 TheAction.Description = "SCCE Geschwindigkeit: " & CInt(AI)
                 TheAction.AdditionalInformation = CInt(AI)
+                Return True
             Case Else
                 'assign Description
                 TheAction.Description = GetActionList(TheAction.ActionID)
