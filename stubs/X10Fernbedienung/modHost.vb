@@ -130,7 +130,7 @@ Public Module modHost
                     Console.WriteLine("unknown command: " & Words(0))
             End Select
         Catch ex As Exception
-            Console.WriteLine("error: " & ex.ToString)
+            Console.WriteLine("error: " & ex.GetType.Name & ": " & ex.Message)
         End Try
     End Sub
 End Module
