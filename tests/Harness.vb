@@ -40,6 +40,8 @@ Public Module Harness
     Public Lok As clsLokOutput
     Public AskedNumber As delIntegerResult
     Private UIContext As SynchronizationContext
+    Private Answering As New List(Of Windows.Forms.Timer)
+    Private Unhandled As Exception ' thrown in the message loop, as by a window's handler
 
     ' Runs Body on the UI thread, which is started, with the plug-ins loaded, at the first call.
     Public Sub OnUI(ByVal Body As Action)
@@ -47,6 +49,7 @@ Public Module Harness
             Dim Ready As New ManualResetEvent(False)
             Dim UIThread As New Thread(Sub()
                                            UIContext = New WindowsFormsSynchronizationContext
+                                           AddHandler Application.ThreadException, Sub(sender, e) Unhandled = e.Exception
                                            Receiver = New clsSendmessageReceiver
                                            GetNumber = Sub(Title As String, DefaultValue As String, Result As delIntegerResult) AskedNumber = Result
                                            Settings.Setting("LokKategorien") = ""
@@ -65,12 +68,21 @@ Public Module Harness
         Dim Failure As Exception = Nothing
         UIContext.Send(Sub()
                            Try
-                               Lok.LoadPlugin(Host) ' the module's host again, which a test's UnloadPlugin clears
+                               ' What a failed test left: its dialogs, their answers, the module's host.
+                               Answering.ForEach(Sub(t) t.Dispose())
+                               Answering.Clear()
+                               For Each Left As Form In Application.OpenForms.Cast(Of Form).Where(Function(f) f IsNot Railway).ToArray
+                                   Left.Dispose()
+                               Next
+                               AlternativeFBModeController = Nothing
+                               Lok.LoadPlugin(Host)
                                Rail.DefinitionListCleared()
                                Arrived(0)
                                Railway.Received.Clear()
                                Host.Raised.Clear()
+                               Unhandled = Nothing
                                Body()
+                               If Unhandled IsNot Nothing Then Throw Unhandled
                            Catch ex As Exception
                                Failure = ex
                            End Try
@@ -115,6 +127,7 @@ Public Module Harness
     Public Sub WhenShown(ByVal Answer As Action(Of Form))
         Dim Before As Form() = Application.OpenForms.Cast(Of Form).ToArray
         Dim Timer As New Windows.Forms.Timer With {.Interval = 50}
+        Answering.Add(Timer)
         AddHandler Timer.Tick, Sub()
                                    Dim Opened As Form = Application.OpenForms.Cast(Of Form).FirstOrDefault(Function(f) f.Visible AndAlso Not Before.Contains(f))
                                    If Opened Is Nothing Then Exit Sub
