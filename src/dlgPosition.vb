@@ -35,6 +35,12 @@ Public Class dlgPosition
         Me.Close()
     End Sub
 
+    Private Sub dlgPosition_FormClosed(ByVal sender As System.Object, ByVal e As System.Windows.Forms.FormClosedEventArgs) Handles Me.FormClosed
+        ' Closing by the title bar's close box or Alt+F4 hands the remote keys back as well.
+        FBMode = EnumFBMode.Standard
+        AlternativeFBModeController = Nothing
+    End Sub
+
     Public Sub GetPositionAndSend(Msg As Integer, ErsterParameter As Integer)
         ' Must run only once per instance, because Dictionary.Add throws if the keys are already
         ' present.

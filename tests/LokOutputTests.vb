@@ -89,6 +89,11 @@ Public Class LokOutputTests
                  Press(19, 19, 98, 98)
                  Assert.Empty(Arrived(0))
                  Assert.Null(AlternativeFBModeController)
+                 Run(Lok, ToBlock, 0)
+                 ' Closed as the title bar's close box closes it.
+                 Application.OpenForms.OfType(Of dlgPosition).Single.Close()
+                 Assert.Equal(EnumFBMode.Standard, FBMode)
+                 Assert.Null(AlternativeFBModeController)
              End Sub)
     End Sub
 
