@@ -91,6 +91,7 @@ Public Class clsLokOutput
             Case 8, 9, 10
                 Dim dlg As New dlgAnAus
                 Dim Modus As Integer = dlg.GetModus(CInt(TheAction.AdditionalInformation))
+                dlg.Dispose()
                 If Modus = 0 Then
                     Return False
                 End If
