@@ -44,12 +44,12 @@ Friend mHost As IHost
 
             Case 3
                 If NewAddress > 255 Or NewAddress < 1 Then Exit Sub
-                Dim ARückmelderController As New dlgPosition
-                ARückmelderController.GetPositionAndSend(15, NewAddress)
+                Dim dlg As New dlgPosition
+                dlg.GetPositionAndSend(15, NewAddress)
 
             Case 4
-                Dim ARückmelderController As New dlgPosition
-                ARückmelderController.GetPositionAndSend(16, NewAddress)
+                Dim dlg As New dlgPosition
+                dlg.GetPositionAndSend(16, NewAddress)
 
             Case 5
                 ' The current StandardLok goes in wParam and the entered number goes in lParam.
@@ -154,13 +154,13 @@ Public Class clsRailRoadNet
                 Dim WeichennummerStr As String = InputBox("Bitte geben Sie die Weichennummer ein.", "Weichennummer", "")
                 If Not IsNumeric(WeichennummerStr) Then Exit Function
 
-                Dim WeichenrichtungStr As MsgBoxResult = MessageBox.Show("Drücken Sie JA, um die Weiche Gerade (Grün) zu stellen oder drücken Sie NEIN, um die Weiche rund (Rot) zu stellen.", "Weichenrichtung", MessageBoxButtons.YesNoCancel)
-                If WeichenrichtungStr = MsgBoxResult.Cancel Then Exit Function
+                Dim Weichenrichtung As MsgBoxResult = MessageBox.Show("Drücken Sie JA, um die Weiche Gerade (Grün) zu stellen oder drücken Sie NEIN, um die Weiche rund (Rot) zu stellen.", "Weichenrichtung", MessageBoxButtons.YesNoCancel)
+                If Weichenrichtung = MsgBoxResult.Cancel Then Exit Function
 
-                TheAction.Description = "Weiche " & CInt(WeichennummerStr) & IIf(WeichenrichtungStr = vbYes, " gerade", " rund") & " stellen"
+                TheAction.Description = "Weiche " & CInt(WeichennummerStr) & IIf(Weichenrichtung = vbYes, " gerade", " rund") & " stellen"
                 ' The stored text is one direction digit followed by the turnout number. Yes gives
                 ' 1 (straight) and No gives 2 (round), so Yes with turnout 12 is stored as "112".
-                TheAction.AdditionalInformation = IIf(WeichenrichtungStr = vbYes, 1, 2) & CInt(WeichennummerStr)
+                TheAction.AdditionalInformation = IIf(Weichenrichtung = vbYes, 1, 2) & CInt(WeichennummerStr)
                 CatchAddinfo = True
             Case 7
                 Dim StartWeicheStr As String = InputBox("Bitte geben Sie die Weichennummer ein.", "Weichennummer", TheAction.AdditionalInformation)
@@ -178,11 +178,11 @@ Public Class clsRailRoadNet
                 Dim WeichennummerStr As String = InputBox("Bitte geben Sie die Zahl, die zur StartWeiche addiert werden soll, ein. Wenn Sie den WeichenController mit 15 initialisiert haben, schaltet ""0"" die Weiche 15, ""2"" dagegen die 17", "Weichennummer", TheAction.AdditionalInformation)
                 If Not IsNumeric(WeichennummerStr) Then Exit Function
 
-                Dim WeichenrichtungStr As MsgBoxResult = MessageBox.Show("Drücken Sie JA, um die Weiche Gerade (Grün) zu stellen oder drücken Sie NEIN, um die Weiche rund (Rot) zu stellen.", "Weichenrichtung", MessageBoxButtons.YesNoCancel)
-                If WeichenrichtungStr = MsgBoxResult.Cancel Then Exit Function
+                Dim Weichenrichtung As MsgBoxResult = MessageBox.Show("Drücken Sie JA, um die Weiche Gerade (Grün) zu stellen oder drücken Sie NEIN, um die Weiche rund (Rot) zu stellen.", "Weichenrichtung", MessageBoxButtons.YesNoCancel)
+                If Weichenrichtung = MsgBoxResult.Cancel Then Exit Function
 
-                TheAction.Description = "Weiche " & CInt(WeichennummerStr) & " über SW " & IIf(WeichenrichtungStr = vbYes, " gerade", " rund") & " stellen"
-                TheAction.AdditionalInformation = IIf(WeichenrichtungStr = vbYes, 1, 2) & CInt(WeichennummerStr)
+                TheAction.Description = "Weiche " & CInt(WeichennummerStr) & " über SW " & IIf(Weichenrichtung = vbYes, " gerade", " rund") & " stellen"
+                TheAction.AdditionalInformation = IIf(Weichenrichtung = vbYes, 1, 2) & CInt(WeichennummerStr)
                 CatchAddinfo = True
             Case Else
                 ' The other actions need no extra input, so their description is simply their
@@ -215,9 +215,9 @@ Public Class clsRailRoadNet
             Case 9
                 ' The offset is added to StartWeiche. With StartWeiche 15, an offset of 2 switches
                 ' turnout 17, as the prompt in CatchAddinfo describes.
-                Sende(13, CInt(StartWeiche) + CInt(AdditionalInformation))
+                Sende(13, StartWeiche + CInt(AdditionalInformation))
             Case 10
-                Sende(12, CInt(StartWeiche) + CInt(AdditionalInformation.Substring(1)), CType(CInt(AdditionalInformation.Substring(0, 1)), IntPtr))
+                Sende(12, StartWeiche + CInt(AdditionalInformation.Substring(1)), CType(CInt(AdditionalInformation.Substring(0, 1)), IntPtr))
             Case 11
                 Sende(14, 6)
             Case 12
@@ -248,7 +248,7 @@ Public Class clsRailRoadNet
     Sub SendmessageReceived(ByRef m As System.Windows.Forms.Message)
         ' Only codes strictly between WM_USER and WM_USER_END are handled. Cases are counted from
         ' 2258, so 2259 is a sensor report, 2260 an error code and 2261 a locomotive event.
-        If m.Msg > CLng(WM_USER) And m.Msg < WM_USER_END Then
+        If m.Msg > WM_USER And m.Msg < WM_USER_END Then
             Select Case m.Msg - 2258
                 Case 1
                     ' LParam 1 maps to event 0 (sensor off) and LParam 2 to event 1 (sensor on).
@@ -314,15 +314,15 @@ Public Class clsRailRoadNet
                 TheEvent.AdditionalInformation &= "&" & LokKategorie
                 Return True
             Case 4
-                Dim Losnummer As String = InputBox("Bitte geben Sie die Nummer der Lok ein, auf die dieses Ereignis reagieren soll.", "Lok-Nummer")
-                If Not IsNumeric(Losnummer) Then Exit Function
-                TheEvent.AdditionalInformation = Losnummer
+                Dim Loknummer As String = InputBox("Bitte geben Sie die Nummer der Lok ein, auf die dieses Ereignis reagieren soll.", "Lok-Nummer")
+                If Not IsNumeric(Loknummer) Then Exit Function
+                TheEvent.AdditionalInformation = Loknummer
 
-                Losnummer = GetLokEventID()
-                If Not IsNumeric(Losnummer) Then Exit Function
-                TheEvent.Description = "LokEvent " & Losnummer & " von Lok " & TheEvent.AdditionalInformation
+                Loknummer = GetLokEventID()
+                If Not IsNumeric(Loknummer) Then Exit Function
+                TheEvent.Description = "LokEvent " & Loknummer & " von Lok " & TheEvent.AdditionalInformation
                 ' The result is stored as "locomotive&eventID", for example "42&1".
-                TheEvent.AdditionalInformation &= "&" & Losnummer
+                TheEvent.AdditionalInformation &= "&" & Loknummer
                 Return True
         End Select
     End Function
@@ -372,12 +372,12 @@ Public Class clsRailRoadNet
     End Function
 
     Public Sub SaveKategorien()
-        Dim [String] As String = ""
+        Dim KategorienText As String = ""
         For Each Kv As KeyValuePair(Of Byte, Integer) In LokKategorien
             ' Each entry is written as "key&value|". For example, {3→7, 5→2} becomes "3&7|5&2|".
-            [String] &= Kv.Key & "&" & Kv.Value & "|"
+            KategorienText &= Kv.Key & "&" & Kv.Value & "|"
         Next
-        Settings.Setting("LokKategorien") = [String]
+        Settings.Setting("LokKategorien") = KategorienText
     End Sub
 
     Private Sub ÖffneKategorien()
@@ -385,13 +385,13 @@ Public Class clsRailRoadNet
         ' Position check.
         Dim StringList() As String = Settings.Setting("LokKategorien").Split("|")
         Dim Position As Integer
-        Dim i As String
-        For Each i In StringList
-            Position = i.IndexOf("&")
+        Dim Eintrag As String
+        For Each Eintrag In StringList
+            Position = Eintrag.IndexOf("&")
             If Position > -1 Then
                 ' Dictionary.Add throws if a key occurs twice in the setting or is already held
                 ' from an earlier load.
-                LokKategorien.Add(CByte(i.Substring(0, Position)), CInt(i.Substring(Position + 1)))
+                LokKategorien.Add(CByte(Eintrag.Substring(0, Position)), CInt(Eintrag.Substring(Position + 1)))
             End If
         Next
     End Sub

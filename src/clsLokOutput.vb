@@ -128,7 +128,7 @@ Public Class clsLokOutput
                 ' Actions 1, 16, 23 and 24 all hand their number to ExSetAddress and differ only
                 ' in SetTo, so SetTo has to be assigned before GetNumber.
                 SetTo = 1
-                X10Interfaces.modExchange.GetNumber("Loknummer", "", New X10Interfaces.delIntegerResult(AddressOf ExSetAddress))
+                X10Interfaces.modExchange.GetNumber("Loknummer", "", AddressOf ExSetAddress)
 
             Case 2
                 Sende(5, StandardLok, CInt(AdditionalInformation)) 'Geschwindigkeit setzen
@@ -173,7 +173,7 @@ Public Class clsLokOutput
 
             Case 16 'RCCE benutzerdef Richtung
                 SetTo = 5
-                X10Interfaces.modExchange.GetNumber("ZielBS", "", New X10Interfaces.delIntegerResult(AddressOf ExSetAddress))
+                X10Interfaces.modExchange.GetNumber("ZielBS", "", AddressOf ExSetAddress)
 
             Case 17 'RCCE letzten Schritt widerrufen
                 Sende(17, StandardLok, 14)
@@ -190,10 +190,10 @@ Public Class clsLokOutput
 
             Case 23
                 SetTo = 3
-                X10Interfaces.modExchange.GetNumber("LokNummer", "", New X10Interfaces.delIntegerResult(AddressOf ExSetAddress))
+                X10Interfaces.modExchange.GetNumber("LokNummer", "", AddressOf ExSetAddress)
             Case 24
                 SetTo = 4
-                X10Interfaces.modExchange.GetNumber("BS-ID", "", New X10Interfaces.delIntegerResult(AddressOf ExSetAddress))
+                X10Interfaces.modExchange.GetNumber("BS-ID", "", AddressOf ExSetAddress)
         End Select
     End Sub
 
