@@ -1,7 +1,7 @@
-' One test a job of clsLokOutput (../shared/JOBS.md 13-20), through the plug-in as the host joins it.
+' One test for each task of clsLokOutput, through the plug-in as the host joins it.
 Public Class LokOutputTests
 
-    <Fact> Sub Job13_StandardLokIsSetWithinItsRange()
+    <Fact> Sub StandardLokIsSetWithinItsRange()
         OnUI(Sub()
                  Run(Lok, NewAction(Lok, 0, Typing("3")), 0)
                  Dim Faster As StrucAction? = NewAction(Lok, 3)
@@ -16,7 +16,7 @@ Public Class LokOutputTests
              End Sub)
     End Sub
 
-    <Fact> Sub Job14_SpeedAndDrivingActionsGoToTheStandardLok()
+    <Fact> Sub SpeedAndDrivingActionsGoToTheStandardLok()
         OnUI(Sub()
                  Lok.ExecuteAction(0, "3")
                  Assert.Equal({"code 5 wParam 3 lParam 500"}, Run(Lok, NewAction(Lok, 2, Typing("500"))))
@@ -27,7 +27,7 @@ Public Class LokOutputTests
              End Sub)
     End Sub
 
-    <Fact> Sub Job15_FunctionIsStoredAfterItsModeAndSentAsModeCommand()
+    <Fact> Sub FunctionIsStoredAfterItsModeAndSentAsModeCommand()
         OnUI(Sub()
                  Lok.ExecuteAction(0, "3")
                  Dim Toggle As StrucAction? = NewAction(Lok, 6, Typing("2"), Clicking("OK"))
@@ -41,7 +41,7 @@ Public Class LokOutputTests
              End Sub)
     End Sub
 
-    <Fact> Sub Job16_ModesOfTheLocoControllerAreOffsetByAction()
+    <Fact> Sub ModesOfTheLocoControllerAreOffsetByAction()
         OnUI(Sub()
                  Lok.ExecuteAction(0, "3")
                  Assert.Equal({"code 17 wParam 3 lParam 1"}, Run(Lok, NewAction(Lok, 8, Pressing(Keys.D1))))
@@ -50,7 +50,7 @@ Public Class LokOutputTests
              End Sub)
     End Sub
 
-    <Fact> Sub Job17_SpeedControlAndRoutePlanningCommands()
+    <Fact> Sub SpeedControlAndRoutePlanningCommands()
         OnUI(Sub()
                  Lok.ExecuteAction(0, "3")
                  Assert.Equal({"code 18 wParam 3 lParam 300"}, Run(Lok, NewAction(Lok, 11, Typing("300"))))
@@ -63,7 +63,7 @@ Public Class LokOutputTests
              End Sub)
     End Sub
 
-    <Fact> Sub Job18_TargetBlockIsAskedAtRunTime()
+    <Fact> Sub TargetBlockIsAskedAtRunTime()
         OnUI(Sub()
                  Lok.ExecuteAction(0, "3")
                  Run(Lok, NewAction(Lok, 16), 0)
@@ -72,7 +72,7 @@ Public Class LokOutputTests
              End Sub)
     End Sub
 
-    <Fact> Sub Job19_PositionDialogTakesRemoteKeys()
+    <Fact> Sub PositionDialogTakesRemoteKeys()
         OnUI(Sub()
                  Lok.ExecuteAction(0, "3")
                  Dim ToBlock As StrucAction? = NewAction(Lok, 7)
@@ -97,7 +97,7 @@ Public Class LokOutputTests
              End Sub)
     End Sub
 
-    <Fact> Sub Job20_GivenLocoOrBlockGoesToAPosition()
+    <Fact> Sub GivenLocoOrBlockGoesToAPosition()
         OnUI(Sub()
                  Run(Lok, NewAction(Lok, 23), 0)
                  AskedNumber(8)

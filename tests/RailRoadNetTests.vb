@@ -1,7 +1,7 @@
-' One test a job of clsRailRoadNet (../shared/JOBS.md 1-12), through the plug-in as the host joins it.
+' One test for each task of clsRailRoadNet, through the plug-in as the host joins it.
 Public Class RailRoadNetTests
 
-    <Fact> Sub Job01_DetectsAndRegistersAtLoadOrSaysItIsMissing()
+    <Fact> Sub DetectsAndRegistersAtLoadOrSaysItIsMissing()
         OnUI(Sub()
                  Railway.Text = "closed"
                  Arrived(0)
@@ -15,7 +15,7 @@ Public Class RailRoadNetTests
              End Sub)
     End Sub
 
-    <Fact> Sub Job02_EmergencyStopAndQuitActionsSendTheirCodes()
+    <Fact> Sub EmergencyStopAndQuitActionsSendTheirCodes()
         OnUI(Sub()
                  For ActionID As Integer = 1 To 4
                      Assert.Equal({"code " & ActionID & " wParam 0 lParam 0"}, Run(Rail, NewAction(Rail, ActionID)))
@@ -23,14 +23,14 @@ Public Class RailRoadNetTests
              End Sub)
     End Sub
 
-    <Fact> Sub Job03_TurnoutActionSendsItsNumberAndCancelRejects()
+    <Fact> Sub TurnoutActionSendsItsNumberAndCancelRejects()
         OnUI(Sub()
                  Assert.Equal({"code 13 wParam 12 lParam 0"}, Run(Rail, NewAction(Rail, 5, Typing("12"))))
                  Assert.Null(NewAction(Rail, 5, Typing(Nothing)))
              End Sub)
     End Sub
 
-    <Fact> Sub Job04_TurnoutDirectionIsStoredBeforeTheNumber()
+    <Fact> Sub TurnoutDirectionIsStoredBeforeTheNumber()
         OnUI(Sub()
                  Dim Straight As StrucAction? = NewAction(Rail, 6, Typing("12"), Clicking("Yes"))
                  Assert.Equal("112", Straight.Value.AdditionalInformation)
@@ -40,7 +40,7 @@ Public Class RailRoadNetTests
              End Sub)
     End Sub
 
-    <Fact> Sub Job05_StartWeicheIsAddedToTheOffset()
+    <Fact> Sub StartWeicheIsAddedToTheOffset()
         OnUI(Sub()
                  Run(Rail, NewAction(Rail, 7, Typing("15")), 0)
                  Assert.Equal({"code 13 wParam 17 lParam 0"}, Run(Rail, NewAction(Rail, 9, Typing("2"))))
@@ -51,14 +51,14 @@ Public Class RailRoadNetTests
              End Sub)
     End Sub
 
-    <Fact> Sub Job06_ManagementWindowsAreAskedFor()
+    <Fact> Sub ManagementWindowsAreAskedFor()
         OnUI(Sub()
                  Assert.Equal({"code 14 wParam 6 lParam 0"}, Run(Rail, NewAction(Rail, 11)))
                  Assert.Equal({"code 14 wParam 7 lParam 0"}, Run(Rail, NewAction(Rail, 12)))
              End Sub)
     End Sub
 
-    <Fact> Sub Job07_EventDefinitionsAreStoredAndAnnounced()
+    <Fact> Sub EventDefinitionsAreStoredAndAnnounced()
         OnUI(Sub()
                  Dim Sensor As StrucEvent? = NewEvent(0, Typing("5"))
                  Assert.Equal("Rückmelder 5 aus [5]", Sensor.Value.Description & " [" & Sensor.Value.AdditionalInformation & "]")
@@ -79,7 +79,7 @@ Public Class RailRoadNetTests
              End Sub)
     End Sub
 
-    <Fact> Sub Job08_SensorReportsRaiseEventsOnlyWhileDefined()
+    <Fact> Sub SensorReportsRaiseEventsOnlyWhileDefined()
         OnUI(Sub()
                  Assert.Empty(Report(2259, 5, 1))
                  Rail.EventLoadedToDefinitionList(New StrucEvent(55, 0, "5"))
@@ -89,7 +89,7 @@ Public Class RailRoadNetTests
              End Sub)
     End Sub
 
-    <Fact> Sub Job09_ErrorReportsAreShown()
+    <Fact> Sub ErrorReportsAreShown()
         OnUI(Sub()
                  For Each Expected As String In {"1 KritischerFehler: Konnte nicht ausgeführt werden!", "2 KritischerFehler: Die angegebene Lok wurde nicht gefunden",
                                                  "3 Info: Als Auftrag hinzugefügt", "4 KritischerFehler: Kein passender LokController gefunden",
@@ -99,7 +99,7 @@ Public Class RailRoadNetTests
              End Sub)
     End Sub
 
-    <Fact> Sub Job10_LocomotiveEventsMatchTheDefinitions()
+    <Fact> Sub LocomotiveEventsMatchTheDefinitions()
         OnUI(Sub()
                  Rail.LokKategorien(42) = 7
                  Assert.Empty(Report(2261, 42, 1))
@@ -112,7 +112,7 @@ Public Class RailRoadNetTests
              End Sub)
     End Sub
 
-    <Fact> Sub Job11_OptionsWindowKeepsCategoriesAcrossARestart()
+    <Fact> Sub OptionsWindowKeepsCategoriesAcrossARestart()
         OnUI(Sub()
                  Dim Plugin As New clsRailRoadNet
                  WhenShown(Sub(Options)
@@ -143,7 +143,7 @@ Public Class RailRoadNetTests
              End Sub)
     End Sub
 
-    <Fact> Sub Job12_UnloadedPluginNoLongerListens()
+    <Fact> Sub UnloadedPluginNoLongerListens()
         OnUI(Sub()
                  Dim Plugin As New clsRailRoadNet
                  Plugin.LoadPlugin(Host)
